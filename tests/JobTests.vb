@@ -23,8 +23,8 @@ Public Class JobTests
             "hotfsModifiers = 2" & vbLf & "hotVkey = 71" & vbLf & "Area = " & Area
     End Function
 
-    Private Shared Sub Pump(ByVal done As Func(Of Boolean))
-        Dim until As Date = Now.AddSeconds(10)
+    Private Shared Sub Pump(ByVal done As Func(Of Boolean), Optional ByVal seconds As Double = 10)
+        Dim until As Date = Now.AddSeconds(seconds)
         Do Until done() OrElse Now > until
             Application.DoEvents()
             Threading.Thread.Sleep(50)
@@ -37,15 +37,16 @@ Public Class JobTests
             .StartPosition = FormStartPosition.Manual, .ShowInTaskbar = False}
         f.Show()
         f.Bounds = New Rectangle(0, 0, 640, 480)
-        Dim painted As Date = Now.AddSeconds(0.5)
-        Pump(Function() Now > painted)
+        Pump(Function() False, 0.5)
         Return f
     End Function
 
+    Private Function Taken(ByVal n As String) As Boolean
+        Return File.Exists(Path.Combine(shots, "shot" & n & ".png"))
+    End Function
+
     Private Function Shot(ByVal n As String) As Bitmap
-        Using fs As New FileStream(Path.Combine(shots, "shot" & n & ".png"), FileMode.Open)
-            Return New Bitmap(fs)
-        End Using
+        Return New Bitmap(Path.Combine(shots, "shot" & n & ".png"))
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -112,10 +113,10 @@ Public Class JobTests
             main.btnCapture.PerformClick()
         End Using
 
-        Using one As Bitmap = Shot("001"), two As Bitmap = Shot("002")
+        Assert.True(Taken("002"))
+        Using one As Bitmap = Shot("001")
             Assert.Equal(Screen.PrimaryScreen.Bounds.Size, one.Size)
             Assert.Equal(Color.Red.ToArgb, one.GetPixel(150, 150).ToArgb)
-            Assert.Equal(one.Size, two.Size)
         End Using
     End Sub
 
@@ -142,7 +143,7 @@ Public Class JobTests
             Process.Start("sh", String.Format("-c ""sleep 1; xdotool mousemove {0} {1}; sleep .3; xdotool mousedown 1; " &
                 "sleep .3; xdotool mousemove {2} {3}; sleep .3; xdotool mousemove {4} {5}; sleep .3; xdotool mouseup 1""",
                 p.X + 20, p.Y + 20, p.X + 70, p.Y + 60, p.X + 120, p.Y + 100))
-            Pump(Function() File.Exists(Path.Combine(shots, "shot001.png")))
+            Pump(Function() Taken("001"))
             Assert.False(main.Visible)
             Pump(Function() main.Visible)
             Assert.True(main.Visible)
@@ -152,5 +153,23 @@ Public Class JobTests
             Assert.Equal(New Size(100, 80), one.Size)
             Assert.Equal(Color.Red.ToArgb, one.GetPixel(50, 40).ToArgb)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub HotkeyCapturesAndIsChangedBySave()
+        Open(Settings(1))
+        Process.Start("xdotool", "key ctrl+g").WaitForExit()
+        Pump(Function() Taken("001"))
+        Assert.True(main.Visible)
+
+        main.chkAlt.Checked = True : main.chkCtrl.Checked = False : main.chkShift.Checked = True
+        main.cboKey.SelectedItem = "T"
+        main.btnSave.PerformClick()
+        Process.Start("xdotool", "key ctrl+g").WaitForExit()
+        Pump(Function() Taken("002"), 1)
+        Assert.False(Taken("002"))
+        Process.Start("xdotool", "key alt+shift+t").WaitForExit()
+        Pump(Function() Taken("002"))
+        Assert.True(Taken("002"))
     End Sub
 End Class

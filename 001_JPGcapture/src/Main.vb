@@ -1,8 +1,10 @@
 ''' <summary>
 ''' The settings window: shows and saves the settings of config.ini, and captures the chosen Area
-''' to the next numbered file.
+''' to the next numbered file, from its button or the global hotkey.
 ''' </summary>
 Public Class Main
+    Private WithEvents hotkey As GlobalHotkeyListener
+
     Private Declare Function GetForegroundWindow Lib "user32" () As IntPtr
     Private Declare Function GetWindowRect Lib "user32" (ByVal hWnd As IntPtr, ByRef lpRect As RECT) As Boolean
 
@@ -19,6 +21,21 @@ Public Class Main
             cboFormat.Items.Add(map_Format_to_Visual(fmt))
         Next
         show_Settings()
+        register_Hotkey()
+    End Sub
+
+    Private Sub register_Hotkey()
+        If hotkey IsNot Nothing Then hotkey.ReleaseHandle()
+        hotkey = New GlobalHotkeyListener(hotId, hotfsModifiers, hotVkey, New Threading.ManualResetEvent(False))
+        hotfsModifiers_reg = hotfsModifiers : hotVkey_reg = hotVkey
+    End Sub
+
+    Private Sub Main_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        hotkey.ReleaseHandle()
+    End Sub
+
+    Private Sub hotkey_HotkeyPressed(ByVal sender As Object, ByVal e As HotkeyEventArgs) Handles hotkey.HotkeyPressed
+        Cap_Area(True)
     End Sub
 
     Private Sub show_Settings()
@@ -51,6 +68,7 @@ Public Class Main
 
         set_Config(Startup_path & "config.ini")
         show_Settings()
+        If hotfsModifiers <> hotfsModifiers_reg Or hotVkey <> hotVkey_reg Then register_Hotkey()
     End Sub
 
     Private Sub btnCapture_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCapture.Click
