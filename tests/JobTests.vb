@@ -160,6 +160,7 @@ Public Class JobTests
         Open(Settings(1))
         Process.Start("xdotool", "key ctrl+g").WaitForExit()
         Pump(Function() Taken("001"))
+        Assert.True(Taken("001"))
         Assert.True(main.Visible)
 
         main.chkAlt.Checked = True : main.chkCtrl.Checked = False : main.chkShift.Checked = True
