@@ -83,6 +83,7 @@ Public Class inVisibleCapWin
     Private Sub inVisibleCapWin_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
         Dim myPen As New Pen(Color.Black, 5)
         e.Graphics.DrawRectangle(myPen, drawRect)
+        myPen.Dispose()
     End Sub
 
     Private Sub inVisibleCapWin_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
