@@ -147,6 +147,13 @@ Public Class JobTests
             Assert.False(main.Visible)
             Pump(Function() main.Visible)
             Assert.True(main.Visible)
+
+            ' A click without a drag captures nothing and brings Main back.
+            main.btnCapture.PerformClick()
+            Process.Start("sh", String.Format("-c ""sleep 1; xdotool mousemove {0} {1} click 1""", p.X + 40, p.Y + 40))
+            Pump(Function() main.Visible)
+            Assert.True(main.Visible)
+            Assert.False(Taken("002"))
         End Using
 
         Using one As Bitmap = Shot("001")

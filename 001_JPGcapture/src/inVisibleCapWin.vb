@@ -68,11 +68,13 @@ Public Class inVisibleCapWin
         ' pixels it may read.
         FinishCap()
 
+        ' A click without a drag selects no region, so nothing is captured.
+        If drawRect.Width = 0 Or drawRect.Height = 0 Then Exit Sub
+
         Dim dst_file As String
         dst_file = makeup_Filename(Scr_num, Dir_Path, Prefix_fn, Subfix_fn)
 
-        ' imgRect must be set before Cap_screen. A click without a drag leaves it at zero width
-        ' and height.
+        ' imgRect must be set before Cap_screen.
         imgRect = drawRect
 
         Debug.Print("draw at (" & CStr(imgRect.X) & "," & CStr(imgRect.Y) & ") (" & CStr(imgRect.Width) & "x" & CStr(imgRect.Height) & ")")
