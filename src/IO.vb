@@ -46,19 +46,19 @@ Friend Module IO
     End Sub
 
     Sub set_Config(ByVal Config_fn As String)
-        Dim Config_r As System.IO.StreamWriter = New System.IO.StreamWriter(Config_fn)
+        Dim Config_w As System.IO.StreamWriter = New System.IO.StreamWriter(Config_fn)
 
         ' Written as "key = value", the form Break_line reads back.
-        Config_r.WriteLine("Dir_Path" & " = " & Dir_Path)
-        Config_r.WriteLine("Prefix_fn" & " = " & Prefix_fn)
-        Config_r.WriteLine("Subfix_fn" & " = " & Subfix_fn)
+        Config_w.WriteLine("Dir_Path" & " = " & Dir_Path)
+        Config_w.WriteLine("Prefix_fn" & " = " & Prefix_fn)
+        Config_w.WriteLine("Subfix_fn" & " = " & Subfix_fn)
 
-        Config_r.WriteLine("hotfsModifiers" & " = " & hotfsModifiers)
-        Config_r.WriteLine("hotVkey" & " = " & hotVkey)
+        Config_w.WriteLine("hotfsModifiers" & " = " & hotfsModifiers)
+        Config_w.WriteLine("hotVkey" & " = " & hotVkey)
 
-        Config_r.WriteLine("Area" & " = " & Area)
-        Config_r.Close()
-        Config_r.Dispose()
+        Config_w.WriteLine("Area" & " = " & Area)
+        Config_w.Close()
+        Config_w.Dispose()
     End Sub
 
     Function Break_line(ByVal Line As String, ByRef Vars As String, ByRef Values As String) As Boolean
