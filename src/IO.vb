@@ -3,7 +3,7 @@ Friend Module IO
     Sub load_default_if_needed()
         'If config.ini is not found, load the default setttings.
         If System.IO.File.Exists(Startup_path & "config.ini") = False Then
-            Dir_Path = "C:\Lexer_trace\" : Prefix_fn = "lexer" : Subfix_fn = "jpg" : hotfsModifiers = 2 : hotVkey = Asc("G")
+            Dir_Path = "C:\Lexer_trace\" : Prefix_fn = "lexer" : Subfix_fn = "jpg" : hotfsModifiers = HotkeyModifierDefinition.Ctrl : hotVkey = Asc("G")
             Area = 2 'foreground is the default
             set_Config(Startup_path & "config.ini")
         End If

@@ -62,22 +62,21 @@ Module general
         ' Inverse of map_Modifier_to_Visual. Alt and Shift gives 1 + 4 = 5.
         srcModifier = 0
 
-        If isAlt = True Then srcModifier += 1
-        If isCtrl = True Then srcModifier += 2
-        If isShift = True Then srcModifier += 4
+        If isAlt = True Then srcModifier += HotkeyModifierDefinition.Alt
+        If isCtrl = True Then srcModifier += HotkeyModifierDefinition.Ctrl
+        If isShift = True Then srcModifier += HotkeyModifierDefinition.Shift
     End Sub
 
 
 
     Public Sub map_vkey_to_Visual(ByVal srcVkey As Integer, ByRef Keyname As String)
-        ' Only T, G and O (key codes 84, 71, 79) are known. Any other code leaves Keyname
-        ' unchanged.
+        ' Only T, G and O are known. Any other code leaves Keyname unchanged.
         Select Case srcVkey
-            Case 84
+            Case Keys.T
                 Keyname = "T"
-            Case 71
+            Case Keys.G
                 Keyname = "G"
-            Case 79
+            Case Keys.O
                 Keyname = "O"
                 Exit Sub
         End Select
@@ -87,11 +86,11 @@ Module general
         ' Any other name leaves srcVkey unchanged.
         Select Case Keyname
             Case "T"
-                srcVkey = 84
+                srcVkey = Keys.T
             Case "G"
-                srcVkey = 71
+                srcVkey = Keys.G
             Case "O"
-                srcVkey = 79
+                srcVkey = Keys.O
                 Exit Sub
         End Select
     End Sub
