@@ -42,7 +42,7 @@ Public Class inVisibleCapWin
         startX = p.X
         startY = p.Y
 
-        Debug.Print("start: " & CStr(startX) & "," & CStr(startY))
+        Debug.Print("start: " & startX & "," & startY)
 
     End Sub
 
@@ -57,7 +57,7 @@ Public Class inVisibleCapWin
             Me.Invalidate(drawRect)
 
 
-            Debug.Print(CStr(p.X) & "," & CStr(p.Y))
+            Debug.Print(p.X & "," & p.Y)
         End If
     End Sub
 
@@ -77,7 +77,7 @@ Public Class inVisibleCapWin
         ' imgRect must be set before Cap_screen.
         imgRect = drawRect
 
-        Debug.Print("draw at (" & CStr(imgRect.X) & "," & CStr(imgRect.Y) & ") (" & CStr(imgRect.Width) & "x" & CStr(imgRect.Height) & ")")
+        Debug.Print("draw at (" & imgRect.X & "," & imgRect.Y & ") (" & imgRect.Width & "x" & imgRect.Height & ")")
 
         Main.Cap_screen(dst_file, Subfix_fn)
     End Sub
