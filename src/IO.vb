@@ -10,12 +10,8 @@ Friend Module IO
     End Sub
 
     Sub get_Startup_path() 'get the startup path of the program.
-        Dim s_path As String
-
-        s_path = System.Windows.Forms.Application.StartupPath
         ' Callers append file names directly, so the trailing "\" is required.
-        s_path = Standardize_path(s_path)
-        Startup_path = s_path
+        Startup_path = Standardize_path(System.Windows.Forms.Application.StartupPath)
     End Sub
 
     Sub get_Config(ByVal Config_fn As String)
@@ -32,7 +28,7 @@ Friend Module IO
             If Break_line(Config_Line, Config_Var, Config_value) Then
                 ' Unknown keys are ignored; keys absent from the file keep their current values.
                 Select Case Config_Var
-                    Case "Dir_Path" : Dir_Path = Config_value : Dir_Path = Standardize_path(Dir_Path)
+                    Case "Dir_Path" : Dir_Path = Standardize_path(Config_value)
                     Case "Prefix_fn" : Prefix_fn = Config_value
                     Case "Subfix_fn" : Subfix_fn = Config_value
                     ' Val yields 0 for non-numeric text.
